@@ -208,6 +208,35 @@ Public Class ctrlDatePicker
         Return bError
     End Function
 
+    Private Function TextToDate(ByVal szRef As String, ByRef dtDate As DateTime, ByRef bNull As Boolean, ByVal FormatType As DateFormatTypes) As Boolean
+        ' Returns True on error. Empty text is no error; anything else must be one whole date in
+        ' FormatType's order, within SqlDateTime's range.
+        bNull = IsNullDateText(szRef, FormatType)
+        If bNull Then Return False
+        If Not DateTime.TryParseExact(szRef, GetFormateDateString(FormatType), Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, dtDate) Then Return True
+        Return dtDate < SqlTypes.SqlDateTime.MinValue.Value OrElse dtDate > SqlTypes.SqlDateTime.MaxValue.Value
+    End Function
+
+    ' Reads txtDate into sqlValue; the text colour records whether it was valid.
+    Private Function UpdateValue() As Boolean
+        Dim dtDate As DateTime
+        Dim bNull As Boolean = False
+        ' Mono's TextChanged sees the prompts in Text; they are read as blanks.
+        If TextToDate(txtDate.Text.Replace(txtDate.PromptChar, " "c).TrimEnd(), dtDate, bNull) Then
+            sqlValue = SqlTypes.SqlDateTime.Null
+            txtDate.ForeColor = Color.Red
+            Return False
+        End If
+        If bNull Then
+            sqlValue = SqlTypes.SqlDateTime.Null
+        Else
+            sqlValue = New SqlTypes.SqlDateTime(dtDate)
+            SetDTPValue(dtDate)
+        End If
+        txtDate.ForeColor = Color.Black
+        Return True
+    End Function
+
     Private Sub SetDTPValue(ByVal dtDate As Date)
         ' The flag makes dtpDate_ValueChanged ignore this change; it must be cleared afterwards or
         ' later user picks would be dropped.
