@@ -53,7 +53,7 @@ Public Class ctrlDatePicker
     ''' Until this flag is set, the calendar and text change handlers return early and raise no
     ''' events.
     ''' </summary>
-    Private Sub ctrlDatePicker_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ctrlDatePicker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         _bInit = True
     End Sub 'ctrlDatePicker_Load 
 
@@ -333,7 +333,7 @@ Public Class ctrlDatePicker
     ' 获得焦点时的判断
     Private _sqlWhenEnter As SqlTypes.SqlDateTime
     Private _bValidWhenEnter As Boolean
-    Private Sub ctrlDatePicker_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ctrlDatePicker_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         _bValidWhenEnter = IsValid()
         ' On invalid entry the old snapshot stays, but _bValidWhenEnter is False, so any valid
         ' value on Leave raises DateChanged.
@@ -343,7 +343,7 @@ Public Class ctrlDatePicker
     End Sub
 
     ' 离开焦点时的时候, 触发事件 刷新
-    Private Sub ctrlDateTimePicker_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ctrlDateTimePicker_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         _bDropDown = False
         ' 验证
         If (Not IsValid OrElse (_bValidWhenEnter AndAlso _sqlWhenEnter.Equals(sqlValue))) Then
@@ -358,6 +358,17 @@ Public Class ctrlDatePicker
         ' While dropped down, calendar changes do not raise ValueChanged.
         _sqlDropDownDate = sqlValue
         _bDropDown = True
+    End Sub
+
+    ' At close-up a date picked in the calendar goes into the box and the value.
+    Private Sub dtpDate_CloseUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtpDate.CloseUp
+        _bDropDown = False
+        Dim dtDate As Date = dtpDate.Value.Date
+        If Not _sqlDropDownDate.Equals(New SqlTypes.SqlDateTime(dtDate)) Then
+            SetTextBoxValue(GetFormatedValue(dtDate))
+            UpdateValue()
+            RaiseEvent SelectedDropDown(Me, dtDate)
+        End If
     End Sub
 
     ' public 选择引发
