@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Installs what a fresh machine lacks, then builds QuaveVia, the tests and the example.
+# Installs what a fresh machine lacks, then builds QuaveVia, the User32.dll stand-in, the tests and the example.
 #   bash build.sh           build only
 #   bash build.sh test      build, then run the tests (under Xvfb)
 #   bash build.sh example   build, then start the example (under Xvfb where there is no DISPLAY)
@@ -9,10 +9,13 @@ need=""
 command -v mono >/dev/null || need="$need mono-devel"
 command -v Xvfb >/dev/null || need="$need xvfb"
 command -v xauth >/dev/null || need="$need xauth"
+command -v gcc >/dev/null || need="$need gcc"
 if [ -n "$need" ]; then
   apt-get update
   DEBIAN_FRONTEND=noninteractive apt-get install -y $need
 fi
+mkdir -p stubs/bin
+gcc -shared -fPIC -O2 -o stubs/bin/libuser32stub.so stubs/user32.c
 dotnet build tests/QuaveVia.Tests.vbproj -nologo -v q
 dotnet build examples/QuaveVia.Example.vbproj -nologo -v q
 
