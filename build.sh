@@ -9,6 +9,7 @@ need=""
 command -v mono >/dev/null || need="$need mono-devel"
 command -v Xvfb >/dev/null || need="$need xvfb"
 command -v xauth >/dev/null || need="$need xauth"
+command -v openbox >/dev/null || need="$need openbox"
 command -v gcc >/dev/null || need="$need gcc"
 if [ -n "$need" ]; then
   apt-get update
@@ -19,7 +20,8 @@ gcc -shared -fPIC -O2 -o stubs/bin/libuser32stub.so stubs/user32.c
 dotnet build tests/QuaveVia.Tests.vbproj -nologo -v q
 dotnet build examples/QuaveVia.Example.vbproj -nologo -v q
 
-# Starts an Xvfb display of its own, for as long as this script runs.
+# Starts an Xvfb display of its own, with a window manager so that forms are activated as on a
+# desktop, for as long as this script runs.
 start_xvfb() {
   local number xvfb
   number=$(mktemp)
@@ -27,7 +29,9 @@ start_xvfb() {
   xvfb=$!
   for _ in $(seq 100); do [ -s "$number" ] && break; sleep 0.1; done
   export DISPLAY=":$(cat "$number")"
-  trap "kill $xvfb 2>/dev/null; rm -f $number" EXIT
+  openbox >/dev/null 2>&1 &
+  trap "kill $! $xvfb 2>/dev/null; rm -f $number" EXIT
+  sleep 1
 }
 
 case "${1:-}" in

@@ -4,9 +4,13 @@ Public Class ctrlSelectBox
 
     End Sub
 
+    ' The list this box shows; it hides rather than closes, so the same instance is shown again.
+    Private _PopupList As New ctrlSelectPopupList()
+
     Sub New()
         ' ‚ÌŒÄ‚Ño‚µ‚Í Windows Form ƒfƒUƒCƒi‚Å•K—v‚Å‚·B
         InitializeComponent()
+        _PopupList._ParentControl = Me
 
         ' InitializeComponent() ŒÄ‚Ño‚µ‚ğ’Ç‰Á‚µ‚½Œã‚ÅŒ^‰Šú‰»‚ğs‚¢‚Ü‚·B
 
@@ -34,7 +38,18 @@ Public Class ctrlSelectBox
     End Sub
 
     Private Sub btSel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btSelA.MouseDown, btSelB.MouseDown
+        ' Just below the box and as wide as it, in screen coordinates.
+        _PopupList.Location = Me.PointToScreen(New Point(0, Me.Height))
+        _PopupList.Width = Me.Width
+        _PopupList.Show()
+        ' The list takes the focus once the mouse-down has ended.
+        tmListFocus.Start()
+    End Sub
 
+    Private Sub tmListFocus_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmListFocus.Tick
+        tmListFocus.Stop()
+        _PopupList.Activate()
+        _PopupList.lvList.Focus()
     End Sub
 
 End Class

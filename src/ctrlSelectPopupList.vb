@@ -13,6 +13,38 @@ Public Class ctrlSelectPopupList
         Me.Hide()
     End Sub
 
+    ' The list is owner-drawn; its header, rows and cells are drawn as it draws them itself.
+    Private Sub lvList_DrawColumnHeader(ByVal sender As Object, ByVal e As DrawListViewColumnHeaderEventArgs) Handles lvList.DrawColumnHeader
+        e.DrawDefault = True
+    End Sub
+
+    Private Sub lvList_DrawItem(ByVal sender As Object, ByVal e As DrawListViewItemEventArgs) Handles lvList.DrawItem
+        e.DrawDefault = True
+    End Sub
+
+    Private Sub lvList_DrawSubItem(ByVal sender As Object, ByVal e As DrawListViewSubItemEventArgs) Handles lvList.DrawSubItem
+        e.DrawDefault = True
+    End Sub
+
+    Private Sub lvList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvList.Click
+        ChooseRow()
+    End Sub
+
+    Private Sub ctrlSelectPopupList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
+        If e.KeyCode = Keys.Enter Then ChooseRow()
+    End Sub
+
+    ''' <summary>
+    ''' The chosen row's first column goes into the owning box's text; with no owning box the list
+    ''' only hides.
+    ''' </summary>
+    Private Sub ChooseRow()
+        If _ParentControl IsNot Nothing AndAlso lvList.SelectedItems.Count > 0 Then
+            _ParentControl.txtText.Text = lvList.SelectedItems(0).Text
+        End If
+        Me.Hide()
+    End Sub
+
 #Region "Windows Calls"
     Private Const WM_CREATE As Integer = &H1
     Private Const WM_KILLFOCUS As Integer = &H8
@@ -61,6 +93,7 @@ Public Class ctrlSelectPopupList
         ' Set after InitializeComponent so it replaces the designer value. With no form border,
         ' this is the popup's only frame.
         Me.lvList.BorderStyle = BorderStyle.FixedSingle
+        Me.lvList.Dock = DockStyle.Fill
 
 
         ' InitializeComponent() ŒÄ‚Ño‚µ‚ğ’Ç‰Á‚µ‚½Œã‚ÅŒ^‰Šú‰»‚ğs‚¢‚Ü‚·B
