@@ -82,14 +82,14 @@ Public Class ctrlDateTimePicker
 
             Select Case innerDateFormat
                 Case DateFormatTypes.DMY
-                    txtDate.Mask = "##/##/####"
                     dtpDate.CustomFormat = "dd/MM/yyyy"
-                Case DateFormatTypes.MDY
                     txtDate.Mask = "##/##/####"
+                Case DateFormatTypes.MDY
                     dtpDate.CustomFormat = "MM/dd/yyyy"
+                    txtDate.Mask = "##/##/####"
                 Case DateFormatTypes.YMD
-                    txtDate.Mask = "####/##/##"
                     dtpDate.CustomFormat = "yyyy/MM/dd"
+                    txtDate.Mask = "####/##/##"
             End Select
         End Set
     End Property
@@ -230,17 +230,20 @@ Public Class ctrlDateTimePicker
     Private Sub BetterDateTimePicker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case innerDateFormat
             Case DateFormatTypes.DMY
-                txtDate.Mask = "##/##/####"
                 dtpDate.CustomFormat = "dd/MM/yyyy"
-            Case DateFormatTypes.MDY
                 txtDate.Mask = "##/##/####"
+            Case DateFormatTypes.MDY
                 dtpDate.CustomFormat = "MM/dd/yyyy"
+                txtDate.Mask = "##/##/####"
             Case DateFormatTypes.YMD
-                txtDate.Mask = "####/##/##"
                 dtpDate.CustomFormat = "yyyy/MM/dd"
+                txtDate.Mask = "####/##/##"
         End Select
         dtpDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         dtpDate.DropDownAlign = System.Windows.Forms.LeftRightAlignment.Right
+        ' Mono raises the mask's TextChanged while Text still shows the prompts, so the text is
+        ' checked again.
+        VerifyValue()
 
         If Not bAllowNull Then
             dtpDate.Value = Date.Today.Date
@@ -353,9 +356,10 @@ Public Class ctrlDateTimePicker
     End Sub
 
     ''' <summary>
-    ''' This keeps text and value in step with the picker after any picker change.
+    ''' This keeps text and value in step with the picker after any picker change. Mono's picker
+    ''' raises only ValueChanged when its value changes, so that is handled too.
     ''' </summary>
-    Private Sub dtpDate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDate.TextChanged
+    Private Sub dtpDate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDate.TextChanged, dtpDate.ValueChanged
         Try
             txtDate.Text = getDTPFormatedValue(dtpDate.Value)
             strValue = dtpDate.Value
