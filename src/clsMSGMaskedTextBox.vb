@@ -22,4 +22,24 @@ Public Class clsMSGMaskedTextBox
         End If
     End Function 'PreProcessMessage 
 
+    ''' <summary>
+    ''' Mono's MaskedTextBox puts its text back from the mask when SelectedText is set, so Cut and
+    ''' Paste replace the selection through the mask's provider.
+    ''' </summary>
+    Public Overrides Property SelectedText() As String
+        Get
+            Return MyBase.SelectedText
+        End Get
+        Set(ByVal value As String)
+            Dim provider As System.ComponentModel.MaskedTextProvider = MaskedTextProvider
+            If provider Is Nothing Then
+                MyBase.SelectedText = value
+                Return
+            End If
+            If SelectionLength > 0 Then provider.RemoveAt(SelectionStart, SelectionStart + SelectionLength - 1)
+            provider.InsertAt(value, SelectionStart)
+            Text = provider.ToString(False, True)
+        End Set
+    End Property
+
 End Class

@@ -116,4 +116,45 @@ Public Class DatePickerTests
         Assert.Single(picked)
     End Sub
 
+    <Fact>
+    Public Sub SharedGetFormatedValueFollowsTheFormat()
+        Dim d As New Date(2024, 3, 5)
+        Assert.Equal("05/03/2024", ctrlDatePicker.GetFormatedValue(d, ctrlDatePicker.DateFormatTypes.DMY))
+        Assert.Equal("03/05/2024", ctrlDatePicker.GetFormatedValue(d, ctrlDatePicker.DateFormatTypes.MDY))
+        Assert.Equal("2024/03/05", ctrlDatePicker.GetFormatedValue(d, ctrlDatePicker.DateFormatTypes.YMD))
+    End Sub
+
+    <Fact>
+    Public Sub ClipboardCopyCutPasteAndSelectAll()
+        Dim dp As ctrlDatePicker = NewPicker()
+        dp.Text = "25/12/2024"
+        dp.SelectAll()
+        dp.Copy()
+        Assert.Equal("25/12/2024", Clipboard.GetText())
+        dp.Cut()
+        Assert.Null(dp.Value)
+
+        dp.SelectAll()
+        Clipboard.SetText("01/01/2025")
+        dp.Paste()
+        Assert.Equal(New Date(2025, 1, 1), dp.Value)
+    End Sub
+
+    Private Class HookedPicker
+        Inherits ctrlDatePicker
+        Public ReadOnly Seen As New List(Of Object)
+        Public Overrides Function CtrlPreProcessMessage(ByVal senderControl As Object, ByVal senderItem As Object, ByRef msg As Message) As Boolean
+            Seen.Add(senderItem)
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub DerivedHookSeesTheInnerBoxKeysFirst()
+        Dim dp As HookedPicker = Place(New HookedPicker())
+        Dim box As MaskedTextBox = Inner(Of MaskedTextBox)(dp)
+        Assert.True(box.PreProcessMessage(KeyDownMessage(box, Keys.D1)))
+        Assert.Same(box, dp.Seen.Single())
+    End Sub
+
 End Class
