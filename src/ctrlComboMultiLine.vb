@@ -115,6 +115,7 @@ Public Class ctrlComboMultiLine
 
 
         e.DrawFocusRectangle()
+        RaiseEvent DrawItem(sender, e)
     End Sub
 
 #Region "adjust Draw format"
