@@ -15,7 +15,11 @@ Public Class DateTimePickerTests
 
     <Fact>
     Public Sub NewEmptyControlIsValid()
-        Dim tp As ctrlDateTimePicker = Place(New ctrlDateTimePicker())
+        Dim tp As New ctrlDateTimePicker()
+        Dim validAtLoad As Boolean
+        AddHandler tp.Load, Sub(s, e) validAtLoad = tp.isValid
+        Place(tp)
+        Assert.True(validAtLoad)
         Assert.True(tp.isValid)
         Assert.Equal(Color.Black, Inner(Of MaskedTextBox)(tp).ForeColor)
         Assert.Equal(DBNull.Value, tp.Value)
