@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Puts the controls under test on a shown form, as a program does, and closes it after each test.
 ''' </summary>
@@ -22,7 +20,7 @@ Public MustInherit Class FormTest
 
     ''' <summary>Calls a control's protected On... method, as the platform does when that event happens.</summary>
     Protected Shared Sub Raise(ByVal ctl As Control, ByVal name As String, ByVal e As EventArgs)
-        ctl.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, New Type() {e.GetType()}, Nothing).Invoke(ctl, New Object() {e})
+        ctl.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, New Type() {e.GetType()}, Nothing).Invoke(ctl, New Object() {e})
     End Sub
 
     ''' <summary>Lets the form's messages and timers run until done is True, for at most five seconds.</summary>
