@@ -325,9 +325,12 @@ Public Class ctrlComboBox
                 cbText.Text() = Value
             Else
                 ' FindString is a case-insensitive prefix match that returns the first hit. For
-                ' example, "ap" selects "Apple" if it comes before "Apricot".
+                ' example, "ap" selects "Apple" if it comes before "Apricot". An empty string,
+                ' which every item begins with, clears the selection instead.
                 idx = cbText.FindString(Value)
-                If idx <> -1 Then
+                If Value = "" Then
+                    cbText.SelectedIndex = -1
+                ElseIf idx <> -1 Then
                     cbText.SelectedIndex = idx
                 Else
                     ' In DropDownList style, a value that matches no item raises this exception

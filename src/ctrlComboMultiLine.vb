@@ -439,9 +439,9 @@ Public Class ctrlComboMultiLine
                 With CType(cbCombo.DataSource, DataTable)
                     Dim k As Integer
                     For k = 0 To .Rows.Count - 1
-                        ' The match is on ItemMember, not DisplayMember. The first matching row
-                        ' wins, and no match throws.
-                        If .Rows(k).Item(_ItemMember) = Value Then
+                        ' The match is on ItemMember, or on DisplayMember, which the getter
+                        ' returns. The first matching row wins, and no match throws.
+                        If .Rows(k).Item(_ItemMember) = Value OrElse .Rows(k).Item(cbCombo.DisplayMember) = Value Then
                             lIndex = k
                             Exit For
                         End If

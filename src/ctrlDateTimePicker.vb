@@ -185,7 +185,7 @@ Public Class ctrlDateTimePicker
             If IsDBNull(strValue) Then
                 Return Convert.DBNull
             Else
-                Return Format(strValue, "yyyy/MM/dd")
+                Return Format(strValue, "yyyy'/'MM'/'dd")
             End If
         End Get
     End Property
@@ -279,11 +279,13 @@ Public Class ctrlDateTimePicker
     Private Sub VerifyValue()
         Dim bNView As Boolean = False
         Dim iDay, iMonth, iYear As Integer
+        ' The mask shows the culture's date separator where it has a slash.
+        Dim szText As String = txtDate.Text.Replace(txtDate.Culture.DateTimeFormat.DateSeparator, "/")
         Try
             ' This branches on the picker's format string, so these literals must match
             ' exactly those set in DateFormat and Load.
             If dtpDate.CustomFormat = "dd/MM/yyyy" Then
-                If txtDate.Text = "  /  /" Then
+                If szText = "  /  /" Then
                     bNView = True
                 Else
                     iYear = CInt(txtDate.Text.Substring(6))
@@ -291,7 +293,7 @@ Public Class ctrlDateTimePicker
                     iDay = CInt(txtDate.Text.Substring(0, 2))
                 End If
             ElseIf dtpDate.CustomFormat = "MM/dd/yyyy" Then
-                If txtDate.Text = "  /  /" Then
+                If szText = "  /  /" Then
                     bNView = True
                 Else
                     iYear = CInt(txtDate.Text.Substring(6))
@@ -299,7 +301,7 @@ Public Class ctrlDateTimePicker
                     iDay = CInt(txtDate.Text.Substring(3, 2))
                 End If
             ElseIf dtpDate.CustomFormat = "yyyy/MM/dd" Then
-                If txtDate.Text = "    /  /" Then
+                If szText = "    /  /" Then
                     bNView = True
                 Else
                     iYear = CInt(txtDate.Text.Substring(0, 4))

@@ -25,6 +25,10 @@ Public Class ComboBoxTests
         Dim ex As Exception = Assert.Throws(Of Exception)(Sub() cb.Text = "Cherry")
         Assert.Equal("No Item found in ComboBox!", ex.Message)
         Assert.Equal("Apple", cb.Text)
+
+        cb.Text = ""
+        Assert.Equal(-1, cb.SelectedIndex)
+        Assert.Equal("", cb.Text)
     End Sub
 
     <Fact>

@@ -64,9 +64,13 @@ Public Class ComboMultiLineTests
         Assert.Equal("Bob", cm.Text)
         Assert.Equal(1, raised)
 
-        Dim ex As Exception = Assert.Throws(Of Exception)(Sub() cm.Text = "Bob")
+        ' The shown DisplayMember text selects its row too.
+        cm.Text = "Ann"
+        Assert.Equal(0, cm.SelectedIndex)
+
+        Dim ex As Exception = Assert.Throws(Of Exception)(Sub() cm.Text = "Cy")
         Assert.Equal("No Item found in ComboBox!", ex.Message)
-        Assert.Equal(1, cm.SelectedIndex)
+        Assert.Equal(0, cm.SelectedIndex)
     End Sub
 
     <Fact>

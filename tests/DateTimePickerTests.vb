@@ -71,6 +71,23 @@ Public Class DateTimePickerTests
     End Sub
 
     <Fact>
+    Public Sub SlashesStandForTheCultureSeparatorOnlyOnScreen()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim tp As ctrlDateTimePicker = NewPicker(ctrlDateTimePicker.DateFormatTypes.DMY)
+            Type(tp, "25122024")
+            Assert.Equal("25.12.2024", Inner(Of MaskedTextBox)(tp).Text)
+            Assert.Equal("2024/12/25", tp.SQLValue)
+            Type(tp, "")
+            Assert.True(tp.isValid)
+            Assert.Equal(DBNull.Value, tp.Value)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClearAndValueShowTheDateInTheCurrentFormat()
         Dim tp As ctrlDateTimePicker = NewPicker(ctrlDateTimePicker.DateFormatTypes.YMD)
         Dim box As MaskedTextBox = Inner(Of MaskedTextBox)(tp)
