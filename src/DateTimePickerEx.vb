@@ -86,8 +86,7 @@ Public Class DateTimePickerEx
             If rc.right < w Then rc.right = w
         End If
 
-        ' Flags of 0 also apply position 0,0 and z-order, not only the size.
-        SetWindowPos(hwnd, IntPtr.Zero, 0, 0, rc.right, rc.bottom, 0)
+        SetWindowPos(hwnd, IntPtr.Zero, 0, 0, rc.right, rc.bottom, SWP_NOMOVE Or SWP_NOZORDER)
     End Sub
 
     Private Function GetWindowStyle(ByVal hwnd As IntPtr) As Integer

@@ -403,6 +403,7 @@ Public Class ctrlComboBox
 
         cbText.Width = Me.Width
         txtText.Width = Me.Width
+        MyBase.OnResize(e)
     End Sub
 
     Private Sub cbText_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles cbText.DrawItem

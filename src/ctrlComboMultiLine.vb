@@ -52,13 +52,14 @@ Public Class ctrlComboMultiLine
         cbCombo.Width = Me.Width
         ' In an owner-drawn variable mode, ItemHeight sets the height of the edit portion, which
         ' is sized here to fill the control.
-        cbCombo.ItemHeight = Me.Height - cbCombo.Margin.Horizontal
+        cbCombo.ItemHeight = Me.Height - cbCombo.Margin.Vertical
         txtText.Left = cbCombo.Margin.Left
         txtText.Top = cbCombo.Margin.Top
         ' The overlay text box stops short by that width, so the combo's drop-down button at the
         ' right stays uncovered.
         txtText.Width = Me.Width - nScrollWidth - 1
         txtText.Height = Me.Height - txtText.Top - cbCombo.Margin.Bottom
+        MyBase.OnResize(e)
     End Sub
 #End Region
 
@@ -91,6 +92,7 @@ Public Class ctrlComboMultiLine
 
 
         strItem = strSelect.Split(ControlChars.Cr) 'character return
+        Dim textBrush As New SolidBrush(e.ForeColor), boldFont As New Font(e.Font, FontStyle.Bold)
         For k As Integer = 0 To strItem.Length - 1
             strItem(k) = strItem(k).Replace(ControlChars.Cr, "")
             strItem(k) = strItem(k).Replace(ControlChars.Lf, "")
@@ -98,19 +100,21 @@ Public Class ctrlComboMultiLine
                 ' Lines are placed at fixed steps of _nItemStringHeight, which MeasureItem set. A
                 ' bold first line uses the same step.
                 e.Graphics.DrawString(strItem(k), _
-                New Font(e.Font, FontStyle.Bold), _
-                New SolidBrush(e.ForeColor), _
+                boldFont, _
+                textBrush, _
                 0.0F, CSng(e.Bounds.Top + k * _nItemStringHeight))
             Else
-                e.Graphics.DrawString(strItem(k), e.Font, New SolidBrush(e.ForeColor), 0.0F, CSng(e.Bounds.Top + k * _nItemStringHeight))
+                e.Graphics.DrawString(strItem(k), e.Font, textBrush, 0.0F, CSng(e.Bounds.Top + k * _nItemStringHeight))
             End If
         Next k
+        textBrush.Dispose()
+        boldFont.Dispose()
 
         If Not bComboboxText Then
             ' The separator goes at the bottom of the fixed-height slot, not after the actual
             ' lines. For example, Top 40 with 2 lines of 13 px puts it at y = 65.
             Dim nPosition As Integer = e.Bounds.Top + _MaxItemLine * _nItemStringHeight - 1
-            e.Graphics.DrawLine(New Pen(Color.Black), 0, nPosition, e.Bounds.Right, nPosition)
+            e.Graphics.DrawLine(Pens.Black, 0, nPosition, e.Bounds.Right, nPosition)
         End If
 
 
@@ -121,9 +125,10 @@ Public Class ctrlComboMultiLine
 #Region "adjust Draw format"
     'adjust DrawMode
     Private Sub calMaxItemLine(ByVal dataobj As Object)
-        ' _MaxItemLine is never reset here, so after a rebind it only grows. n counts the lines in
-        ' all rows. For rows "A" & Cr & "B" and "C", n = 3 and _MaxItemLine = 2.
+        ' _MaxItemLine is counted again for each table. n counts the lines in all rows. For rows
+        ' "A" & Cr & "B" and "C", n = 3 and _MaxItemLine = 2.
         If dataobj Is Nothing Then Exit Sub
+        _MaxItemLine = 0
         Dim obj As DataTable = CType(dataobj, DataTable)
         Dim n As Integer = 0
         Dim k As Integer
@@ -166,7 +171,9 @@ Public Class ctrlComboMultiLine
             strItems(k) = strItems(k).Replace(ControlChars.Cr, "")
             strItems(k) = strItems(k).Replace(ControlChars.Lf, "")
             If _bBoldInFirstLine AndAlso k = 0 Then
-                sizef = e.Graphics.MeasureString(strItems(k), New Font(cbCombo.Font, FontStyle.Bold))
+                Using boldFont As New Font(cbCombo.Font, FontStyle.Bold)
+                    sizef = e.Graphics.MeasureString(strItems(k), boldFont)
+                End Using
             Else
                 sizef = e.Graphics.MeasureString(strItems(k), cbCombo.Font)
             End If

@@ -45,6 +45,7 @@ Public Class ctrlDatePicker
         Me.txtDate.Left = Me.dtpDate.Margin.Left
         Me.txtDate.Top = Me.dtpDate.Margin.Top
         Me.txtDate.Width = Me.Width - otherSize - 1
+        MyBase.OnResize(e)
 
     End Sub
 

@@ -103,19 +103,19 @@ Public Class ctrlDateTimePicker
     ''' </summary>
     Public ReadOnly Property Day() As Short
         Get
-            Return IIf(IsDBNull(strValue), 0, dtpDate.Value.Day)
+            Return IIf(IsDBNull(strValue) OrElse IsNothing(strValue), 0, dtpDate.Value.Day)
         End Get
     End Property
 
     Public ReadOnly Property Month() As Short
         Get
-            Return IIf(IsDBNull(strValue), 0, dtpDate.Value.Month)
+            Return IIf(IsDBNull(strValue) OrElse IsNothing(strValue), 0, dtpDate.Value.Month)
         End Get
     End Property
 
     Public ReadOnly Property Year() As Short
         Get
-            Return IIf(IsDBNull(strValue), 0, dtpDate.Value.Year)
+            Return IIf(IsDBNull(strValue) OrElse IsNothing(strValue), 0, dtpDate.Value.Year)
         End Get
     End Property
     Public Property ReadOnlyCtrl() As Boolean
@@ -210,6 +210,7 @@ Public Class ctrlDateTimePicker
         txtDate.Left = dtpDate.Margin.Left
         txtDate.Top = dtpDate.Margin.Top
         txtDate.Width = Me.Width - wIE - 1
+        MyBase.OnResize(e)
     End Sub
     Private Function getDTPFormatedValue(ByVal val As Date) As String
         Select Case innerDateFormat

@@ -35,6 +35,7 @@ Public Class ctrlSelectBox
         ' Height always follows the bordered text box, so the control cannot be made taller than
         ' one line.
         Me.Height = txtBorder.Height
+        MyBase.OnResize(e)
     End Sub
 
     Private Sub btSel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btSelA.MouseDown, btSelB.MouseDown
