@@ -1,13 +1,13 @@
 Public Class ctrlDateTimePicker
 
 #Region "Members"
-    Private strValue            As Object = Convert.DBNull
+    Private objValue            As Object = Convert.DBNull
     ''' <summary>
     ''' This defaults to DMY, the first enum member, until DateFormat is set.
     ''' </summary>
     Private innerDateFormat     As DateFormatTypes
     Private propDateFormat      As DateFormatTypes = DateFormatTypes.Auto
-    Private boptional           As Boolean = False
+    Private bChecked            As Boolean = False
     Private bAllowNull          As Boolean = True
     Private ValidInput          As Boolean = True
     Public Enum DateFormatTypes
@@ -60,10 +60,10 @@ Public Class ctrlDateTimePicker
     ''' </summary>
     Public Property Checked() As Boolean
         Get
-            Return boptional
+            Return bChecked
         End Get
         Set(ByVal Value As Boolean)
-            boptional = Value
+            bChecked = Value
         End Set
     End Property
 
@@ -103,19 +103,19 @@ Public Class ctrlDateTimePicker
     ''' </summary>
     Public ReadOnly Property Day() As Short
         Get
-            Return IIf(IsDBNull(strValue) OrElse IsNothing(strValue), 0, dtpDate.Value.Day)
+            Return IIf(IsDBNull(objValue) OrElse IsNothing(objValue), 0, dtpDate.Value.Day)
         End Get
     End Property
 
     Public ReadOnly Property Month() As Short
         Get
-            Return IIf(IsDBNull(strValue) OrElse IsNothing(strValue), 0, dtpDate.Value.Month)
+            Return IIf(IsDBNull(objValue) OrElse IsNothing(objValue), 0, dtpDate.Value.Month)
         End Get
     End Property
 
     Public ReadOnly Property Year() As Short
         Get
-            Return IIf(IsDBNull(strValue) OrElse IsNothing(strValue), 0, dtpDate.Value.Year)
+            Return IIf(IsDBNull(objValue) OrElse IsNothing(objValue), 0, dtpDate.Value.Year)
         End Get
     End Property
     Public Property ReadOnlyCtrl() As Boolean
@@ -131,7 +131,7 @@ Public Class ctrlDateTimePicker
 
     Public Property Value() As Object
         Get
-            Return strValue
+            Return objValue
         End Get
         Set(ByVal Value As Object)
             Try
@@ -140,11 +140,10 @@ Public Class ctrlDateTimePicker
                 bValueChanging = True
                 dtpDate.SuspendLayout()
                 txtDate.SuspendLayout()
-                strValue = Value
+                objValue = Value
                 ' Only DBNull and Nothing count as empty. Nothing is stored as given, not
                 ' turned into DBNull.
-                If IsDBNull(strValue) OrElse IsNothing(strValue) Then
-                    strValue = Value
+                If IsDBNull(objValue) OrElse IsNothing(objValue) Then
                     Select Case innerDateFormat
                         Case DateFormatTypes.DMY
                             txtDate.Text = "  /  /"
@@ -156,19 +155,19 @@ Public Class ctrlDateTimePicker
 
 
                 Else
-                    Debug.Assert(TypeOf strValue Is Date) 'hela tiden
+                    Debug.Assert(TypeOf objValue Is Date) 'hela tiden
 
                     ' This copies only the date part, so any time of day is dropped from the
                     ' picker.
-                    dtpDate.Value = New Date(strValue.Year, strValue.Month, strValue.Day)
+                    dtpDate.Value = New Date(objValue.Year, objValue.Month, objValue.Day)
 
-                    txtDate.Text = getDTPFormatedValue(strValue)
+                    txtDate.Text = getDTPFormatedValue(objValue)
                 End If
                 txtDate.ForeColor = Color.Black
                 ValidInput = True
 
             Catch ex As Exception
-                strValue = Convert.DBNull
+                objValue = Convert.DBNull
             End Try
             dtpDate.ResumeLayout()
             txtDate.ResumeLayout()
@@ -182,10 +181,10 @@ Public Class ctrlDateTimePicker
     ''' </summary>
     Public ReadOnly Property SQLValue() As Object
         Get
-            If IsDBNull(strValue) Then
+            If IsDBNull(objValue) Then
                 Return Convert.DBNull
             Else
-                Return Format(strValue, "yyyy'/'MM'/'dd")
+                Return Format(objValue, "yyyy'/'MM'/'dd")
             End If
         End Get
     End Property
@@ -204,12 +203,12 @@ Public Class ctrlDateTimePicker
 
         ' txtRef is hidden and has borders and both scroll bars. Its outer width minus its
         ' drawable width gives the space left clear on the right of txtDate.
-        Dim wIE As Integer = txtRef.Width - g.VisibleClipBounds.Width
+        Dim otherSize As Integer = txtRef.Width - g.VisibleClipBounds.Width
         g.Dispose()
 
         txtDate.Left = dtpDate.Margin.Left
         txtDate.Top = dtpDate.Margin.Top
-        txtDate.Width = Me.Width - wIE - 1
+        txtDate.Width = Me.Width - otherSize - 1
         MyBase.OnResize(e)
     End Sub
     Private Function getDTPFormatedValue(ByVal val As Date) As String
@@ -228,7 +227,7 @@ Public Class ctrlDateTimePicker
         bDropDown = False
     End Sub
 
-    Private Sub BetterDateTimePicker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctrlDateTimePicker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case innerDateFormat
             Case DateFormatTypes.DMY
                 dtpDate.CustomFormat = "dd/MM/yyyy"
@@ -267,7 +266,7 @@ Public Class ctrlDateTimePicker
         End If
 
     End Sub
-    Private Sub txtDate_Leave1(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDate.Leave
+    Private Sub txtDate_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDate.Leave
         bDropDown = False
         VerifyValue()
     End Sub
@@ -278,7 +277,7 @@ Public Class ctrlDateTimePicker
     ''' red, invalid and DBNull.
     ''' </summary>
     Private Sub VerifyValue()
-        Dim bNView As Boolean = False
+        Dim bNull As Boolean = False
         Dim iDay, iMonth, iYear As Integer
         ' The mask shows the culture's date separator where it has a slash.
         Dim szText As String = txtDate.Text.Replace(txtDate.Culture.DateTimeFormat.DateSeparator, "/")
@@ -287,7 +286,7 @@ Public Class ctrlDateTimePicker
             ' exactly those set in DateFormat and Load.
             If dtpDate.CustomFormat = "dd/MM/yyyy" Then
                 If szText = "  /  /" Then
-                    bNView = True
+                    bNull = True
                 Else
                     iYear = CInt(txtDate.Text.Substring(6))
                     iMonth = CInt(txtDate.Text.Substring(3, 2))
@@ -295,7 +294,7 @@ Public Class ctrlDateTimePicker
                 End If
             ElseIf dtpDate.CustomFormat = "MM/dd/yyyy" Then
                 If szText = "  /  /" Then
-                    bNView = True
+                    bNull = True
                 Else
                     iYear = CInt(txtDate.Text.Substring(6))
                     iMonth = CInt(txtDate.Text.Substring(0, 2))
@@ -303,28 +302,28 @@ Public Class ctrlDateTimePicker
                 End If
             ElseIf dtpDate.CustomFormat = "yyyy/MM/dd" Then
                 If szText = "    /  /" Then
-                    bNView = True
+                    bNull = True
                 Else
                     iYear = CInt(txtDate.Text.Substring(0, 4))
                     iMonth = CInt(txtDate.Text.Substring(5, 2))
                     iDay = CInt(txtDate.Text.Substring(8, 2))
                 End If
             End If
-            If bNView AndAlso AllowNull Then
-                strValue = Convert.DBNull
+            If bNull AndAlso AllowNull Then
+                objValue = Convert.DBNull
                 txtDate.ForeColor = Color.Black
                 ValidInput = True
                 Exit Sub
-            ElseIf bNView AndAlso Not AllowNull Then
+            ElseIf bNull AndAlso Not AllowNull Then
                 ' This routes an empty entry into the same invalid path as bad input.
                 Throw New Exception("Not Allow Null")
             End If
-            strValue = New Date(iYear, iMonth, iDay)
+            objValue = New Date(iYear, iMonth, iDay)
             dtpDate.Value = New Date(iYear, iMonth, iDay)
             txtDate.ForeColor = Color.Black
             ValidInput = True
         Catch ex As Exception
-            strValue = Convert.DBNull
+            objValue = Convert.DBNull
             txtDate.ForeColor = Color.Red
             ValidInput = False
         End Try
@@ -365,7 +364,7 @@ Public Class ctrlDateTimePicker
     Private Sub dtpDate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpDate.TextChanged, dtpDate.ValueChanged
         Try
             txtDate.Text = getDTPFormatedValue(dtpDate.Value)
-            strValue = dtpDate.Value
+            objValue = dtpDate.Value
             txtDate.ForeColor = Color.Black
             ValidInput = True
         Catch ex As Exception
@@ -412,7 +411,7 @@ Public Class ctrlDateTimePicker
 
         VerifyValue()
         If isValid Then
-            RaiseEvent TimeTextChanged(Me, IIf(strValue Is DBNull.Value, Nothing, strValue))
+            RaiseEvent TimeTextChanged(Me, IIf(objValue Is DBNull.Value, Nothing, objValue))
 
         Else
             RaiseEvent TimeTextChanged(Me, Nothing)
