@@ -344,7 +344,7 @@ Public Class ctrlDatePicker
     End Sub
 
     ' 离开焦点时的时候, 触发事件 刷新
-    Private Sub ctrlDateTimePicker_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub ctrlDatePicker_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         _bDropDown = False
         ' 验证
         If (Not IsValid OrElse (_bValidWhenEnter AndAlso _sqlWhenEnter.Equals(sqlValue))) Then
