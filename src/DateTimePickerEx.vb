@@ -58,8 +58,7 @@ Public Class DateTimePickerEx
 #Region "Private Methods"
 
     Private Function DateTime_GetMonthCal(ByVal hwnd As IntPtr) As IntPtr
-        Dim h As New IntPtr(SendMessage(hwnd, DTM_GETMONTHCAL, IntPtr.Zero, IntPtr.Zero))
-        Return h
+        Return New IntPtr(SendMessage(hwnd, DTM_GETMONTHCAL, IntPtr.Zero, IntPtr.Zero))
     End Function
 
     Private Function MonthCal_GetMinReqRect(ByVal hwnd As IntPtr, ByRef rc As RECT) As Boolean

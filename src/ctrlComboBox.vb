@@ -204,7 +204,7 @@ Public Class ctrlComboBox
         End Get
         Set(ByVal Value As Integer)
             If cbText.DropDownStyle = ComboBoxStyle.DropDownList Then Return
-            cbText.SelectionLength() = Value
+            cbText.SelectionLength = Value
         End Set
     End Property
 
@@ -215,7 +215,7 @@ Public Class ctrlComboBox
         End Get
         Set(ByVal Value As Integer)
             If cbText.DropDownStyle = ComboBoxStyle.DropDownList Then Return
-            cbText.SelectionStart() = Value
+            cbText.SelectionStart = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -224,7 +224,7 @@ Public Class ctrlComboBox
             Return cbText.DataSource
         End Get
         Set(ByVal Value As Object)
-            cbText.DataSource() = Value
+            cbText.DataSource = Value
         End Set
     End Property
 
@@ -234,7 +234,7 @@ Public Class ctrlComboBox
             Return cbText.DisplayMember
         End Get
         Set(ByVal Value As String)
-            cbText.DisplayMember() = Value
+            cbText.DisplayMember = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -243,7 +243,7 @@ Public Class ctrlComboBox
             Return cbText.ValueMember
         End Get
         Set(ByVal Value As String)
-            cbText.ValueMember() = Value
+            cbText.ValueMember = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -252,7 +252,7 @@ Public Class ctrlComboBox
             Return cbText.Sorted
         End Get
         Set(ByVal Value As Boolean)
-            cbText.Sorted() = Value
+            cbText.Sorted = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -261,7 +261,7 @@ Public Class ctrlComboBox
             Return cbText.MaxDropDownItems
         End Get
         Set(ByVal Value As Integer)
-            cbText.MaxDropDownItems() = Value
+            cbText.MaxDropDownItems = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -270,7 +270,7 @@ Public Class ctrlComboBox
             Return cbText.DropDownWidth
         End Get
         Set(ByVal Value As Integer)
-            cbText.DropDownWidth() = Value
+            cbText.DropDownWidth = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -279,7 +279,7 @@ Public Class ctrlComboBox
             Return cbText.DroppedDown
         End Get
         Set(ByVal Value As Boolean)
-            cbText.DroppedDown() = Value
+            cbText.DroppedDown = Value
         End Set
     End Property
 
@@ -322,7 +322,7 @@ Public Class ctrlComboBox
             Dim idx As Integer
             If cbText.DropDownStyle = ComboBoxStyle.DropDown _
             Or cbText.DropDownStyle = ComboBoxStyle.Simple Then
-                cbText.Text() = Value
+                cbText.Text = Value
             Else
                 ' FindString is a case-insensitive prefix match that returns the first hit. For
                 ' example, "ap" selects "Apple" if it comes before "Apricot". An empty string,
@@ -371,7 +371,7 @@ Public Class ctrlComboBox
             Return cbText.DropDownStyle
         End Get
         Set(ByVal Value As ComboBoxStyle)
-            cbText.DropDownStyle() = Value
+            cbText.DropDownStyle = Value
         End Set
     End Property
     <System.ComponentModel.Category("Extended ComboBox")> _
@@ -380,7 +380,7 @@ Public Class ctrlComboBox
             Return cbText.DrawMode
         End Get
         Set(ByVal Value As DrawMode)
-            cbText.DrawMode() = Value
+            cbText.DrawMode = Value
         End Set
     End Property
 #End Region

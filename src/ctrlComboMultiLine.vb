@@ -65,7 +65,6 @@ Public Class ctrlComboMultiLine
 
 #Region "control Combobox and textbox"
     'Combobox Drawing
-    Dim k As Integer
     Private Sub cbCombo_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles cbCombo.DrawItem
         'Check output text
         If _ItemMember = "" Then Exit Sub
